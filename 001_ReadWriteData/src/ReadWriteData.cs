@@ -77,9 +77,10 @@ namespace ReadWriteData
             baudRate = BAUD_RATE_19_2_KBAUD;
             parity = PARITY_EVEN;
 
-            // Create a copy using the character arrays (as required by the library).
-            hostName = IP_ADDRESS.ToCharArray();
-            port = SERIAL_PORT.ToCharArray();
+            // Create a copy using the character arrays (as required by the library), each ending in
+            // the null that ends a C string.
+            hostName = (IP_ADDRESS + '\0').ToCharArray();
+            port = (SERIAL_PORT + '\0').ToCharArray();
 
             // Open the port. Set the parameters and make the call.
             fixed (uint* phPort = &hPort)
@@ -100,13 +101,21 @@ namespace ReadWriteData
                         Console.WriteLine("slxOpenTcpPort() returned a {0}", returnValue);
                     }
 
-                    // Open the device with the open port handle and device ID.
-                    returnValue = isoLynx.slxOpenDev(phDevice, DEVICE_ID, hPort);
+                    // Open the device with the open port handle and device ID, if the port opened.
+                    if (returnValue == 0)
+                    {
+                        returnValue = isoLynx.slxOpenDev(phDevice, DEVICE_ID, hPort);
+
+                        // Display the return value. Main closes only a device that opened, so
+                        // release the port here if it did not.
+                        Console.WriteLine("slxOpenDev() returned a {0}", returnValue);
+                        if (returnValue != 0)
+                            isoLynx.slxClosePort(hPort);
+                    }
                 }
             }
 
-            // Display the return value and send a new line to an output.
-            Console.WriteLine("slxOpenDev() returned a {0}", returnValue);
+            // Send a new line to an output.
             Console.WriteLine();
 
             return returnValue;

@@ -48,6 +48,8 @@ Public Class isoLynxDemoForm
     End Sub
 
     Private Sub isoLynxDemoForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' Stop the 500 ms reads and writes before the handles they use are closed.
+        aTimer.Dispose()
         If isoLynxConnected Then
             closeProtocol(hPort, hDevice)
         End If
@@ -62,7 +64,7 @@ Public Class isoLynxDemoForm
 
     Private Sub ListBoxSerialPorts_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBoxSerialPorts.SelectedIndexChanged
         ' Choosing a port implies serial, so the radio button follows the list selection.
-        RadioButtonSerial.Select()
+        RadioButtonSerial.Checked = True
         ButtonConnect.Enabled = True
     End Sub
 
@@ -249,12 +251,13 @@ Public Class isoLynxDemoForm
 
         ' Convert bit value (received in variable data) to temperature in C
         ' scaling for 0 to 500 degrees C spans 0 to 10 volts on ADC.
+        ' A box is left empty when the read failed.
         temperature = (AnalogIOArray(1) * 500.0 / 16384.0) - 0.0
-        TextBoxTemperature.Text = temperature.ToString("F2")
+        TextBoxTemperature.Text = If(rv = 0, temperature.ToString("F2"), "")
 
         ' Convert bit value (received in variable data) to ohms
         potentiometer = AnalogIOArray(0) * 1000.0 / 16384.0
-        TextBoxPotInput.Text = potentiometer.ToString("F1")
+        TextBoxPotInput.Text = If(rv = 0, potentiometer.ToString("F1"), "")
     End Sub
 
     Public Sub WriteAnalogData()
@@ -280,8 +283,8 @@ Public Class isoLynxDemoForm
         ' Explicitly read device value before updating
         retVal = slx200ReadDigitalData(hDevice, boardAddress, panel, DigitalIOArray(0), count)
 
-        ' update textbox
-        TextBoxDChan0.Text = DigitalIOArray(0).ToString
+        ' update textbox, left empty when the read failed
+        TextBoxDChan0.Text = If(retVal = 0, DigitalIOArray(0).ToString, "")
     End Sub
 
     Private Sub BlinkLED()
