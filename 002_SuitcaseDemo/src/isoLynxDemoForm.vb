@@ -113,7 +113,7 @@ Public Class isoLynxDemoForm
         Dim retVal As Integer
         Dim devNet As Byte
         devNet = 31
-        Dim ipAddr As String = New String("192.168.0.215")
+        Dim ipAddr As String = "192.168.0.215"
         Dim portNum As Short = 502
         Dim comPort As String = ListBoxSerialPorts.SelectedItem
         Dim baud As Integer = 19200
